@@ -40,9 +40,10 @@ Public Class connection
         End If
 
 
+        Dim rd As HanaDataReader = Nothing
         Try
             Dim cmd As New HanaCommand(command, conn)
-            Dim rd As HanaDataReader = cmd.ExecuteReader()
+            rd = cmd.ExecuteReader()
 
             While rd.Read()
                 i = i + 1
@@ -57,6 +58,7 @@ Public Class connection
             rd.Close()
 
         Catch ex As Exception
+            If rd IsNot Nothing Then rd.Close()
             MsgBox(ex.Message)
             ' A failed query returns 0, the same as an empty result.
             Return 0
